@@ -54,7 +54,6 @@ Partial Class Puzzle
         '
         Me.MenuePuzzle.Index = 0
         Me.MenuePuzzle.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.Mischen, Me.Loesen, Me.MenuItem4, Me.BildOeffnen, Me.BildEntfernen, Me.NummernDunkel, Me.NummernEinblenden, Me.MenuItem2, Me.Beenden})
-        Me.MenuePuzzle.Shortcut = System.Windows.Forms.Shortcut.CtrlM
         Me.MenuePuzzle.Text = "&Puzzle"
         '
         'Mischen
