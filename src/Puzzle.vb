@@ -79,6 +79,7 @@ Public Class Puzzle
         ' Collection is 1-based, hence the +1 on the random index; Remove(r) removes by position.
         Dim Entnommen As New Collection
         Dim x, y, r As Integer
+        Dim i, Fehlstellen As Integer
         Dim RndGen As New System.Random
 
         Do
@@ -94,10 +95,20 @@ Public Class Puzzle
                     Entnommen.Remove(r)
                 Next
             Next
+            ' Only half of all deals can be solved: the pairs of numbers out of order, read row by
+            ' row without the empty slot, plus (Dimension+1) times the rows below the empty slot
+            ' must come out even.
+            Fehlstellen = 0
+            For r = 0 To Dimension * Dimension - 1
+                If Feld(r Mod Dimension, r \ Dimension).Nummer = 0 Then Fehlstellen += (Dimension + 1) * (Dimension - 1 - r \ Dimension)
+                For i = r + 1 To Dimension * Dimension - 1
+                    If Feld(i Mod Dimension, i \ Dimension).Nummer > 0 And Feld(i Mod Dimension, i \ Dimension).Nummer < Feld(r Mod Dimension, r \ Dimension).Nummer Then Fehlstellen += 1
+                Next
+            Next
             ' SetzeCursors recomputes the solved flag read by the loop condition, so a shuffle
-            ' that happens to come out solved is repeated.
+            ' that happens to come out solved, or can't be solved, is repeated.
             SetzeCursors()
-        Loop Until Not Feld(0, 0).PuzzleIstGeloest
+        Loop Until Not Feld(0, 0).PuzzleIstGeloest And Fehlstellen Mod 2 = 0
 
         'Zugzähler auf 0 setzen
         ZugAnzahl = 0

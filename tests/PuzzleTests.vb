@@ -12,6 +12,18 @@ Public Class PuzzleTests
         Return Teile(F).OrderBy(Function(T) T.yIndex).ThenBy(Function(T) T.xIndex).Select(Function(T) T.Nummer).ToArray()
     End Function
 
+    ''' <summary>
+    ''' The textbook rule: the pairs of tiles out of order, read row by row, are even on an odd-sized
+    ''' board; on an even-sized one, they plus the gap's row counted from the bottom are odd.
+    ''' </summary>
+    Private Shared Function IstLoesbar(ByVal F As Puzzle) As Boolean
+        Dim N As Integer() = Nummern(F)
+        Dim D As Integer = CInt(Math.Sqrt(N.Length))
+        Dim Fehlstellen As Integer = Enumerable.Range(0, N.Length).Sum(Function(i) N.Skip(i + 1).Count(Function(Z) Z > 0 AndAlso Z < N(i)))
+        If D Mod 2 = 1 Then Return Fehlstellen Mod 2 = 0
+        Return (Fehlstellen + D - Array.IndexOf(N, 0) \ D) Mod 2 = 1
+    End Function
+
     <Fact>
     Public Sub Start_ZeigtGemischtes4x4Feld()
         Using F As Puzzle = Starte()
@@ -79,6 +91,11 @@ Public Class PuzzleTests
                 Assert.False(IstGeloest(F))
                 Assert.Equal(Enumerable.Range(0, 16), Nummern(F).OrderBy(Function(n) n))
                 Assert.Equal("0 Züge", F.StatusBar.Text)
+                ' Half of all random deals can't be solved; no shuffle may give one.
+                For Versuch As Integer = 1 To 20
+                    Mische()
+                    Assert.True(IstLoesbar(F))
+                Next
             Next
         End Using
     End Sub
@@ -101,6 +118,7 @@ Public Class PuzzleTests
             Fuenf.PerformClick()
             Assert.Equal(Enumerable.Range(0, 25), Nummern(F).OrderBy(Function(n) n))
             Assert.False(IstGeloest(F))
+            Assert.True(IstLoesbar(F))
             Assert.Equal({"&5"}, F.MenuDimension.MenuItems.Cast(Of MenuItem)().Where(Function(M) M.Checked).Select(Function(M) M.Text))
 
             Klicke(Teile(F).First(Function(T) T.Cursor IsNot Cursors.No))
