@@ -173,6 +173,7 @@ Public Class Puzzle
                 For Each Element In Controls
                     If Element.Name Like "P_*" Then
                         Controls.Remove(Element)
+                        Element.Dispose()
                         Nochwas = False
                         Exit For
                     End If
@@ -282,6 +283,7 @@ Public Class Puzzle
     End Sub
 
     Private Sub SetzeBild(ByVal B As Image)
+        If Bild IsNot Nothing Then Bild.Dispose()
         Bild = B
         Dim PuzzleTeil As PuzzleTeil
         For Each PuzzleTeil In Feld
@@ -350,6 +352,7 @@ Public Class Puzzle
     Private Sub Info_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Info.Click
         Dim iDialog As New InfoDialog
         iDialog.ShowDialog()
+        iDialog.Dispose()
     End Sub
 
     Private Sub SetzeNummernEinblenden(ByVal b As Boolean)

@@ -92,7 +92,7 @@ Public Class PuzzleTeil
         Set(ByVal value As Boolean)
             If _NummerDunkel <> value Then
                 _NummerDunkel = value
-                If _NummerEinblenden Then Me.Invalidate()
+                If _NummerEinblenden Or _Bild Is Nothing Then Me.Invalidate()
             End If
         End Set
     End Property
@@ -135,7 +135,9 @@ Public Class PuzzleTeil
                 Dim col As Integer
                 If _NummerDunkel Then col = 0 Else col = 255
                 ' Alpha 96 makes the number semi-transparent so the picture still shows through.
-                e.Graphics.DrawString(_Nummer.ToString, New Font("Arial", Me.Height \ 5, FontStyle.Bold), New SolidBrush(Color.FromArgb(96, col, col, col)), 1, 1)
+                Using Schrift As New Font("Arial", Me.Height \ 5, FontStyle.Bold), Pinsel As New SolidBrush(Color.FromArgb(96, col, col, col))
+                    e.Graphics.DrawString(_Nummer.ToString, Schrift, Pinsel, 1, 1)
+                End Using
             End If
         End If
         ' The border is drawn only while unsolved, so a solved puzzle shows one seamless picture.
