@@ -158,7 +158,7 @@ Public Class Puzzle
         ' refreshed either way.
         If Dimension <> D Then
             Me.Cursor = Cursors.WaitCursor
-            Dim Nochwas As Boolean
+            Dim Fertig As Boolean
             Dim Element As Control
 
             Dimension = D
@@ -168,17 +168,17 @@ Public Class Puzzle
             Do
                 ' The scan restarts after each removal because changing Controls inside For Each
                 ' breaks the enumeration. It ends once a pass finds no "P_" control.
-                Nochwas = True
+                Fertig = True
 
                 For Each Element In Controls
                     If Element.Name Like "P_*" Then
                         Controls.Remove(Element)
                         Element.Dispose()
-                        Nochwas = False
+                        Fertig = False
                         Exit For
                     End If
                 Next
-            Loop Until Nochwas
+            Loop Until Fertig
 
             Dim PuzzleTeil As PuzzleTeil
 
