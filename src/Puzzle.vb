@@ -85,7 +85,7 @@ Public Class Puzzle
         Do
             ' Refilled on every pass because the previous pass emptied it: values 0 to
             ' Dimension²-1, 0 to 15 for 4x4.
-            For r = 0 To Dimension * (Dimension) - 1
+            For r = 0 To Dimension * Dimension - 1
                 Entnommen.Add(r)
             Next
             For x = 0 To Dimension - 1

@@ -141,7 +141,7 @@ Public Class PuzzleTeil
             End If
         End If
         ' The border is drawn only while unsolved, so a solved puzzle shows one seamless picture.
-        If Not (_PuzzleIstGeloest) Then
+        If Not _PuzzleIstGeloest Then
             e.Graphics.DrawRectangle(SystemPens.ControlLightLight, Me.DisplayRectangle)
         End If
     End Sub
