@@ -45,7 +45,7 @@ Public Class PuzzleTeil
             Return _yIndex
         End Get
         Set(ByVal Value As Integer)
-            If Value < 0 Or Value >= _Dimension Then Throw New ArgumentOutOfRangeException("yIndey", "Der yIndey muss zwischen 0 und Dimension - 1 liegen.")
+            If Value < 0 Or Value >= _Dimension Then Throw New ArgumentOutOfRangeException("yIndex", "Der yIndex muss zwischen 0 und Dimension - 1 liegen.")
             _yIndex = Value
         End Set
     End Property
